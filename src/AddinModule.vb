@@ -275,7 +275,7 @@ Partial Public Class AddinModule
     End Sub
 
     Private Sub btnWordSave_OnClick(sender As Object, control As AddinExpress.MSO.IRibbonControl, pressed As Boolean) Handles btnWordSave.OnClick, btnExcelPowerpointSave.OnClick
-        moCaseDoc.SaveDocument()
+        SaveDocument()
     End Sub
     Private Sub btnWordSaveToCase_OnClick(sender As Object, control As AddinExpress.MSO.IRibbonControl, pressed As Boolean) Handles btnWordSaveToCase.OnClick
         Dim lRet As Integer = 0
