@@ -40,7 +40,6 @@ Namespace KHDocumentSelector
 				oForm.Controls.AddRange({oList, oButtons})
 				oForm.AcceptButton = btnOK
 				oForm.CancelButton = btnCancel
-				AddHandler oList.DoubleClick, Sub() oForm.DialogResult = DialogResult.OK
 
 				Dim eResult = If(hOwner = IntPtr.Zero, oForm.ShowDialog(), oForm.ShowDialog(New OwnerWindow(hOwner)))
 				If eResult <> DialogResult.OK OrElse oList.SelectedItems.Count = 0 Then Return ""
