@@ -335,7 +335,7 @@ Partial Public Class AddinModule
 
 	Private Sub AdxBackstageFastCommandButton1_OnClick(sender As Object, control As AddinExpress.MSO.IRibbonControl) Handles btnOpenFromCase.OnClick
 		' The first branch whose TypeOf test matches runs. Errors from the selector or from
-		' opening the file are swallowed.
+		' opening the file are shown by the Open methods.
 		Select Case True
 			Case TypeOf HostApplication Is Word.Application
 				Try
@@ -386,7 +386,7 @@ Partial Public Class AddinModule
 			End If
 
 		Catch ex As Exception
-
+			MsgBox(ex.Message, MsgBoxStyle.Exclamation, "Cannot open document")
 		End Try
 
 	End Sub
@@ -410,7 +410,7 @@ Partial Public Class AddinModule
 				TryCast(Me.HostApplication, Excel.Application).Workbooks.Open(lFilePath)
 			End If
 		Catch ex As Exception
-
+			MsgBox(ex.Message, MsgBoxStyle.Exclamation, "Cannot open document")
 		End Try
 
 	End Sub
@@ -437,7 +437,7 @@ Partial Public Class AddinModule
 
 			End If
 		Catch ex As Exception
-
+			MsgBox(ex.Message, MsgBoxStyle.Exclamation, "Cannot open document")
 		End Try
 
 	End Sub

@@ -56,7 +56,11 @@ Namespace Microsoft.Office.Interop
 		Public Property Active As T
 
 		Public Function Open(FileName As String) As T
-			Active = CType(Activator.CreateInstance(GetType(T), FileName), T)
+			Try
+				Active = CType(Activator.CreateInstance(GetType(T), FileName), T)
+			Catch ex As System.Reflection.TargetInvocationException
+				Throw ex.InnerException
+			End Try
 			Return Active
 		End Function
 	End Class

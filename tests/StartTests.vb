@@ -52,6 +52,7 @@ Public Class StartTests
 			Dim sShown = Assert.Single(Dialogs(Sub() iRet = AddinModule.CurrentInstance.SaveToCase(False), msCase))
 			Assert.Contains("version 2", sShown)
 			Assert.Equal(-1, iRet)
+			Assert.Contains("version 2", Assert.Single(Dialogs(Sub() moHost.Click("Save"), msCase)))
 		Finally
 			Sql("UPDATE schema_version SET version = 1")
 		End Try
