@@ -231,9 +231,14 @@ Namespace KHCaseDocs
 
 		''' <summary>Updates the Case variables that the document has; adds the ones asked for.</summary>
 		Private Shared Sub SetVariables(oDocument As Word.Document, oRow As DataRow, bAddTrackRef As Boolean, bAddVersion As Boolean)
-			SetVariable(oDocument, TrackRefVariable, oRow("reference") & "/" & oRow("id"), bAddTrackRef)
+			SetVariable(oDocument, TrackRefVariable, TrackRef(oRow), bAddTrackRef)
 			SetVariable(oDocument, VersionVariable, CStr(oRow("version")), bAddVersion)
 		End Sub
+
+		''' <summary>The track reference of a Case document: its case reference and document number.</summary>
+		Private Shared Function TrackRef(oRow As DataRow) As String
+			Return oRow("reference") & "/" & oRow("id")
+		End Function
 
 		Private Shared Sub SetVariable(oDocument As Word.Document, sName As String, sValue As String, bAdd As Boolean)
 			Try
@@ -257,7 +262,7 @@ Namespace KHCaseDocs
 				MsgBox("This document is not in " & CaseLabel & ".", MsgBoxStyle.Information, "Document Information")
 				Exit Sub
 			End If
-			MsgBox(Describe(oRow) & vbCrLf & "Track reference: " & oRow("reference") & "/" & oRow("id") & vbCrLf &
+			MsgBox(Describe(oRow) & vbCrLf & "Track reference: " & TrackRef(oRow) & vbCrLf &
 				"Saved by: " & oRow("saved_by") & " on " & oRow("saved_on") & vbCrLf & "File: " & oRow("file_path"),
 				MsgBoxStyle.Information, "Document Information")
 		End Sub
