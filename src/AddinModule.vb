@@ -128,7 +128,6 @@ Partial Public Class AddinModule
         Catch ex As Exception
         End Try
         If bNullMoCaseDoc Then Exit Sub
-        If bNullMoCaseDoc Then Exit Sub
         moCaseDoc.DocumentVersionInfo(False)
         moCaseDoc.UpdateDocFields()
     End Sub
@@ -140,7 +139,6 @@ Partial Public Class AddinModule
             bNullMoCaseDoc = moCaseDoc Is Nothing
         Catch ex As Exception
         End Try
-        If bNullMoCaseDoc Then Exit Sub
         If bNullMoCaseDoc Then Exit Sub
         moCaseDoc.DocumentVersionInfo(True)
         moCaseDoc.UpdateDocFields()
@@ -155,7 +153,6 @@ Partial Public Class AddinModule
         Catch ex As Exception
         End Try
         If bNullMoCaseDoc Then Exit Sub
-        If bNullMoCaseDoc Then Exit Sub
         moCaseDoc.UpdateDocFields()
     End Sub
 
@@ -166,7 +163,6 @@ Partial Public Class AddinModule
             bNullMoCaseDoc = moCaseDoc Is Nothing
         Catch ex As Exception
         End Try
-        If bNullMoCaseDoc Then Exit Sub
         If bNullMoCaseDoc Then Exit Sub
         moCaseDoc.ShowDocInfo()
     End Sub
@@ -243,7 +239,6 @@ Partial Public Class AddinModule
         End Try
         If bNullMoCaseDoc Then Exit Sub
         Dim lRet As KHCaseDocs.CaseDoc.FindInCaseReturnCodes
-        If bNullMoCaseDoc Then Exit Sub
         lRet = moCaseDoc.FindInCase()
         ' Success is silent. Any code not listed is shown by its enum name.
         Select Case lRet
@@ -265,7 +260,6 @@ Partial Public Class AddinModule
             bNullMoCaseDoc = moCaseDoc Is Nothing
         Catch ex As Exception
         End Try
-        If bNullMoCaseDoc Then Exit Sub
         If bNullMoCaseDoc Then Exit Sub
         lRet = moCaseDoc.SaveAsVersion()
         ' Any non-zero result is reported. There is no special case for -3999 here.
