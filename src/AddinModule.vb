@@ -327,7 +327,7 @@ Partial Public Class AddinModule
 		OpenWordDocumentFromCase(HostApplication)
 	End Sub
 
-	Private Sub AdxBackstageFastCommandButton1_OnClick(sender As Object, control As AddinExpress.MSO.IRibbonControl) Handles btnOpenFromCase.OnClick
+	Private Sub btnOpenFromCase_OnClick(sender As Object, control As AddinExpress.MSO.IRibbonControl) Handles btnOpenFromCase.OnClick
 		' The first branch whose TypeOf test matches runs. Errors from the selector or from
 		' opening the file are shown by the Open methods.
 		Select Case True
