@@ -169,7 +169,7 @@ Partial Public Class AddinModule
 
     ''' <summary>
     ''' Returns 0 on success and -1 when the database is not compatible or there is no CaseDoc.
-    ''' Otherwise it returns the SaveToCase code, including -3999.
+    ''' Otherwise it returns the SaveToCase code, including SavedAsPDF (-3999).
     ''' </summary>
     Public Function SaveDocument() As Integer
         If Not (KHCaseDocs.CaseDoc.IsDBCompatible) Then Return -1
@@ -183,7 +183,7 @@ Partial Public Class AddinModule
         If lRet = 0 Then
             Return 0
         Else
-            If lRet = -3999 Then
+            If lRet = KHCaseDocs.CaseDoc.SavedAsPDF Then
                 'The document was not saved in Case because it was exported as PDF
             Else
                 Dim sMsgStr As String = "Error saving document to Case. Save To Result: " & lRet.ToString
@@ -212,10 +212,10 @@ Partial Public Class AddinModule
         If lRet = 0 Then
             Return 0
         Else
-            ' -3999 means the document was exported as PDF and not stored in Case. No message is
+            ' SavedAsPDF (-3999) means the document was exported as PDF and not stored in Case. No message is
             ' shown, but the code is still returned, so callers that test for 0 treat it as not
             ' saved.
-            If lRet = -3999 Then
+            If lRet = KHCaseDocs.CaseDoc.SavedAsPDF Then
                 'The document was not saved in Case because it was exported as PDF
             Else
                 Dim sMsgStr As String = "Error saving document to Case. Save To Result: " & lRet.ToString
@@ -262,7 +262,7 @@ Partial Public Class AddinModule
         End Try
         If bNullMoCaseDoc Then Exit Sub
         lRet = moCaseDoc.SaveAsVersion()
-        ' Any non-zero result is reported. There is no special case for -3999 here.
+        ' Any non-zero result is reported. There is no special case for SavedAsPDF here.
         If lRet <> 0 Then
             MsgBox("Error saving document to Case. Save To Result: " & lRet.ToString)
         End If
